@@ -77,6 +77,7 @@ int CAN_Close(int Handle)
 int CAN_Write(int Handle, CAN_MSG *msg)
 {
     struct timespec now;
+    CAN_MSG *frame;
     CHANNEL *c = channel(Handle);
     if (!c)
         return -4;
@@ -85,9 +86,9 @@ int CAN_Write(int Handle, CAN_MSG *msg)
         c->count--;
     }
     clock_gettime(CLOCK_MONOTONIC, &now);
-    c->frames[(c->first + c->count) % FRAMES] = *msg;
-    c->frames[(c->first + c->count) % FRAMES].Timestamp = (uint16_t)(now.tv_sec * 1000 + now.tv_nsec / 1000000);
-    c->count++;
+    frame = &c->frames[(c->first + c->count++) % FRAMES];
+    *frame = *msg;
+    frame->Timestamp = (uint16_t)(now.tv_sec * 1000 + now.tv_nsec / 1000000);
     return 1;
 }
 
