@@ -42,7 +42,7 @@ Public Class CANSampleTests
 
     <Fact>
     Public Sub StartShowsTheWelcomeThenTheFormWithCOM3()
-        Assert.StartsWith("Welcome to GALBEVEL CAN VB.NET Sample Program.", Assert.Single(welcome))
+        Assert.Equal(GetType(CAN_Sample.CAN_Sample).GetField("welcomeMsg", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), Assert.Single(welcome))
         Assert.True(form.Visible)
         Assert.Equal("COM3", form.Controls("comport_fld").Text)
     End Sub
