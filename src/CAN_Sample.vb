@@ -54,6 +54,8 @@ Public Class CAN_Sample
     End Sub
 
     Private Sub open_button_Click(sender As Object, e As EventArgs) Handles open_button.Click
+        ' Close the channel already open, so that its handle is not lost.
+        If myHandle > 0 Then CAN_Close(myHandle)
         myHandle = CAN_Open(comport_fld.Text, "1000", "00000000", "00000000", CLng("1"), CInt("2"))
 
         If myHandle > 0 Then
@@ -80,6 +82,7 @@ Public Class CAN_Sample
 
         If result = 1 Then
             MsgBox("CAN_Close successful!")
+            myHandle = 0
 
         ElseIf result = -4 Then
             MsgBox("COM port is not open!")
@@ -136,6 +139,11 @@ Public Class CAN_Sample
             MsgBox("Error communicating with device!")
         End If
 
+    End Sub
+
+    Private Sub CAN_Sample_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If myHandle > 0 Then CAN_Close(myHandle)
+        myHandle = 0
     End Sub
 
 End Class

@@ -51,6 +51,7 @@ Public Class CANSampleTests
     Public Sub OpenGivesAHandleOrThePortError()
         Assert.Equal("CAN Open successful!", Press("open_button"))
         Assert.True(CAN_Sample.CAN_Sample.myHandle > 0)
+        Assert.Equal("CAN Open successful!", Press("open_button"))
         Assert.Equal("CAN_Close successful!", Press("close_button"))
 
         form.Controls("comport_fld").Text = ""
@@ -79,6 +80,18 @@ Public Class CANSampleTests
     Public Sub CloseOnlyOnce()
         Press("open_button")
         Assert.Equal("CAN_Close successful!", Press("close_button"))
+        Assert.Equal(0, CAN_Sample.CAN_Sample.myHandle)
         Assert.Equal("COM port is not open!", Press("close_button"))
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheFormClosesTheChannel()
+        Press("open_button")
+        form.Close()
+        Assert.Equal(0, CAN_Sample.CAN_Sample.myHandle)
+        Messages(Sub() form = New CAN_Sample.CAN_Sample())
+        form.Show()
+        Assert.Equal("CAN Open successful!", Press("open_button"))
+        Press("close_button")
     End Sub
 End Class
