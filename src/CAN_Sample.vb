@@ -56,7 +56,7 @@ Public Class CAN_Sample
     Private Sub open_button_Click(sender As Object, e As EventArgs) Handles open_button.Click
         ' Close the channel already open, so that its handle is not lost.
         If myHandle > 0 Then CAN_Close(myHandle)
-        myHandle = CAN_Open(comport_fld.Text, "1000", "00000000", "00000000", CLng("1"), CInt("2"))
+        myHandle = CAN_Open(comport_fld.Text, "1000", "00000000", "00000000", 1, 2)
 
         If myHandle > 0 Then
             MsgBox("CAN Open successful!")
