@@ -99,7 +99,7 @@ Public Class CAN_Sample
         ' &H1FFFFFFF is the largest 29-bit value, the top of the extended CAN identifier range.
         myWriteCANMSG.Id = &H1FFFFFFF
         myWriteCANMSG.Size = 8
-        For i = 0 To 8 - 1 Step 1
+        For i = 0 To 7
             ' This writes bytes 0, 1, 2 … 7.
             myWriteCANMSG.Data(i) = i
         Next
